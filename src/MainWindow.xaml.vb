@@ -323,9 +323,8 @@ Partial Public Class MainWindow
             ' The picker image uses Stretch None, so the mouse position maps onto the bitmap
             ' without scaling. Outside the bitmap the crop or copy throws, the catch swallows it,
             ' and the previous colour stays.
-            Dim crbmp As New CroppedBitmap(bmp, New Int32Rect(Mouse.GetPosition(ImgPicker).X, Mouse.GetPosition(ImgPicker).Y, 1, 1))
-
             Try
+                Dim crbmp As New CroppedBitmap(bmp, New Int32Rect(Mouse.GetPosition(ImgPicker).X, Mouse.GetPosition(ImgPicker).Y, 1, 1))
                 crbmp.CopyPixels(pix, 4, 0)
                 ' CopyPixels writes the one pixel's bytes as blue, green, red, so index 2 is red
                 ' and index 0 is blue. The brush copy at alpha 128 tints the frame around the
