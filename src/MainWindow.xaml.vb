@@ -404,7 +404,7 @@ Partial Public Class MainWindow
 
     Private Sub BtnInkEmail_Click(sender As Object, e As RoutedEventArgs) Handles BtnInkEmail.Click
         def_snd.Play()
-        Dim fname As String = base_dir & "is_" & Replace(DateTime.Now.ToLongTimeString, ":", "") & "_" & Replace(DateTime.Now.ToShortDateString, ".", "") & ".jpg"
+        Dim fname As String = base_dir & "is_" & DateTime.Now.ToString("HHmmss") & "_" & DateTime.Now.ToString("ddMMyyyy") & ".jpg"
         Dim bmp = New RenderTargetBitmap(CInt(InkCanvas1.ActualWidth), CInt(InkCanvas1.ActualHeight), 96, 96, PixelFormats.Default)
         bmp.Render(InkCanvas1)
         Dim encoder = New JpegBitmapEncoder()
