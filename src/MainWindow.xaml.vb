@@ -57,7 +57,7 @@ Partial Public Class MainWindow
         BtnCamStop.Height = 0
         BtnCamPhoto.Height = 0
 
-        imgVideo.Source = New BitmapImage(New Uri("pack://application:,,/blank.jpg"))
+        imgVideo.Source = New BitmapImage(New Uri("pack://application:,,,/blank.jpg"))
 
     End Sub
 
@@ -116,7 +116,7 @@ Partial Public Class MainWindow
         If webcam_started Then
             webcam.Stop()
             webcam_started = False
-            imgVideo.Source = New BitmapImage(New Uri("pack://application:,,/blank.jpg"))
+            imgVideo.Source = New BitmapImage(New Uri("pack://application:,,,/blank.jpg"))
         End If
         BrdCamSys.Visibility = Windows.Visibility.Hidden
         BtnCamRun.IsEnabled = True
@@ -368,7 +368,7 @@ Partial Public Class MainWindow
             daxx.AutoReverse = True
             tt.BeginAnimation(TranslateTransform.XProperty, daxx)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -414,7 +414,8 @@ Partial Public Class MainWindow
             encoder.Save(file)
             file.Close()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+            Exit Sub
         End Try
 
         Dim msg As New MailMessage()
@@ -428,7 +429,7 @@ Partial Public Class MainWindow
         msg.Priority = MailPriority.Normal
 
         Dim client As New SmtpClient()
-        client.Credentials = New System.Net.NetworkCredential("user", "passw")
+        client.Credentials = New System.Net.NetworkCredential("user", System.Configuration.ConfigurationManager.AppSettings("smtp_password"))
         client.Port = 25
         client.Host = "smtp.yandex.ru"
         client.EnableSsl = True
@@ -439,8 +440,10 @@ Partial Public Class MainWindow
             client.Send(msg)
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
+        msg.Dispose()
+        client.Dispose()
 
     End Sub
 
