@@ -20,7 +20,7 @@ Partial Public Class MainWindow
     Private base_dir As String = AppDomain.CurrentDomain.BaseDirectory
     Private webcam_started As Boolean = False
     Private pick_vis = False
-    Private picket_mouse_down As Boolean = False
+    Private picker_mouse_down As Boolean = False
     Private md_timer As New System.Windows.Threading.DispatcherTimer
     Private prepost As Boolean = False
     Private bmp1 As InteropBitmap
@@ -222,7 +222,7 @@ Partial Public Class MainWindow
         InkCanvas1.EditingMode = InkCanvasEditingMode.Ink
     End Sub
 
-    Private Sub BtnInkErase1_Click(sender As Object, e As RoutedEventArgs) Handles BtnInkErase.Click
+    Private Sub BtnInkErase_Click(sender As Object, e As RoutedEventArgs) Handles BtnInkErase.Click
         def_snd.Play()
         BtnInkPaint.Effect = eff_off
         BtnInkHL.Effect = eff_off
@@ -301,7 +301,7 @@ Partial Public Class MainWindow
     End Sub
 
     Private Sub ImgPicker_MouseDown(sender As Object, e As MouseButtonEventArgs) Handles ImgPicker.MouseDown
-        picket_mouse_down = True
+        picker_mouse_down = True
         ' A plain click picks the colour under the pointer without any movement. MouseMove reads
         ' the position from Mouse rather than from its arguments, so passing Nothing works.
         ImgPicker_MouseMove(Nothing, Nothing)
@@ -310,12 +310,12 @@ Partial Public Class MainWindow
     Private Sub ImgPicker_MouseUp(sender As Object, e As MouseButtonEventArgs) Handles ImgPicker.MouseUp
         ' Releasing the button ends picking and slides the palette away.
         Pick_Hide()
-        picket_mouse_down = False
+        picker_mouse_down = False
     End Sub
 
     Private Sub ImgPicker_MouseMove(sender As Object, e As MouseEventArgs) Handles ImgPicker.MouseMove
 
-        If picket_mouse_down Then
+        If picker_mouse_down Then
             Dim bmp As New BitmapImage
             Dim pix(4) As Byte
             bmp = ImgPicker.Source
@@ -381,11 +381,11 @@ Partial Public Class MainWindow
         Else
             bmp2 = imgVideo.Source
 
-            For yY As Double = 1 To imgVideo.Source.Width Step 50 '50 pixels on X
-                For yX As Double = 1 To imgVideo.Source.Height Step 50 '50 pixels on Y
+            For x As Double = 1 To imgVideo.Source.Width Step 50 '50 pixels on X
+                For y As Double = 1 To imgVideo.Source.Height Step 50 '50 pixels on Y
 
-                    Dim cbmp = New CroppedBitmap(bmp1, New Int32Rect(yY, yX, 1, 1))
-                    Dim cbmp2 = New CroppedBitmap(bmp2, New Int32Rect(yY, yX, 1, 1))
+                    Dim cbmp = New CroppedBitmap(bmp1, New Int32Rect(x, y, 1, 1))
+                    Dim cbmp2 = New CroppedBitmap(bmp2, New Int32Rect(x, y, 1, 1))
 
                     Try
                         cbmp.CopyPixels(pix1, 4, 0)
@@ -396,8 +396,8 @@ Partial Public Class MainWindow
 
                     rms = rms + pix1(2) + pix1(1) + pix1(0) - pix2(2) - pix2(1) - pix2(0)
 
-                Next yX
-            Next yY
+                Next y
+            Next x
 
         End If
     End Sub
