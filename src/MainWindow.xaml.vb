@@ -447,11 +447,11 @@ Partial Public Class MainWindow
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As RoutedEventArgs) Handles Button1.Click
+    Private Sub BtnInkClose_Click(sender As Object, e As RoutedEventArgs) Handles BtnInkClose.Click
         Me.Close()
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As RoutedEventArgs) Handles Button3.Click
+    Private Sub BtnCamClose_Click(sender As Object, e As RoutedEventArgs) Handles BtnCamClose.Click
         Me.Close()
     End Sub
 
@@ -459,27 +459,27 @@ Partial Public Class MainWindow
     ''' Each tab has its own max button. Both labels are updated so whichever tab is shown reads
     ''' correctly.
     ''' </summary>
-    Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
+    Private Sub BtnInkMax_Click(sender As Object, e As RoutedEventArgs) Handles BtnInkMax.Click
         If WindowState = Windows.WindowState.Maximized Then
             WindowState = Windows.WindowState.Normal
-            Button2.Content = "max"
-            Button4.Content = "max"
+            BtnInkMax.Content = "max"
+            BtnCamMax.Content = "max"
         Else
             WindowState = Windows.WindowState.Maximized
-            Button2.Content = "min"
-            Button4.Content = "min"
+            BtnInkMax.Content = "min"
+            BtnCamMax.Content = "min"
         End If
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As RoutedEventArgs) Handles Button4.Click
+    Private Sub BtnCamMax_Click(sender As Object, e As RoutedEventArgs) Handles BtnCamMax.Click
         If WindowState = Windows.WindowState.Maximized Then
             WindowState = Windows.WindowState.Normal
-            Button2.Content = "max"
-            Button4.Content = "max"
+            BtnInkMax.Content = "max"
+            BtnCamMax.Content = "max"
         Else
             WindowState = Windows.WindowState.Maximized
-            Button2.Content = "min"
-            Button4.Content = "min"
+            BtnInkMax.Content = "min"
+            BtnCamMax.Content = "min"
         End If
     End Sub
 
