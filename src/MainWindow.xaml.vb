@@ -316,9 +316,8 @@ Partial Public Class MainWindow
     Private Sub ImgPicker_MouseMove(sender As Object, e As MouseEventArgs) Handles ImgPicker.MouseMove
 
         If picker_mouse_down Then
-            Dim bmp As New BitmapImage
+            Dim bmp As BitmapSource = ImgPicker.Source
             Dim pix(4) As Byte
-            bmp = ImgPicker.Source
 
             ' The picker image uses Stretch None, so the mouse position maps onto the bitmap
             ' without scaling. Outside the bitmap the crop or copy throws, the catch swallows it,
